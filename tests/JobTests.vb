@@ -156,7 +156,7 @@ Public Class JobTests
         RunKey(Registry.CurrentUser, True)
         Dim z3 = Choose("Just me")
         Assert.Equal("justme", z3.Tag)
-        Assert.False(IsOpen("Setupz1") OrElse IsOpen("Setupz2"))
+        WaitUntil(Function() Not IsOpen("Setupz1") AndAlso Not IsOpen("Setupz2"), "Setupz1 and Setupz2 closed")
         Dim bar = CType(z3.Controls("ProgressBar1"), ProgressBar)
         ' Four ticks of Timer1 bring the bar to 32; the install waits for the fifth.
         WaitUntil(Function() bar.Value >= 32, "four ticks")
