@@ -124,9 +124,10 @@ Public Class JobTests
         Dim box = Window(Function(form) form.Modal, "a message box")
         Dim texts = From field In box.GetType().GetFields(BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.DeclaredOnly)
                     Where field.FieldType Is GetType(String) Select text = CStr(field.GetValue(box)) Where text <> ""
+        Dim shown = box.Text & ": " & String.Join(" ", texts)
         box.BeginInvoke(New MethodInvoker(AddressOf box.Close))
         WaitUntil(Function() Not OpenForms().Contains(box), "the message box closed")
-        Return box.Text & ": " & String.Join(" ", texts)
+        Return shown
     End Function
 
     ''' <summary>Starts the program and goes through Setupz1 and Setupz2 to setupz3.</summary>
