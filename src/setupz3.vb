@@ -38,14 +38,16 @@ Public Class setupz3
     End Sub
 
     Sub instJustMe()
-        curinstprogress.AppendText(Environment.NewLine & "[CGUI] [SetupZ3] " & "[JM] Copying installation files...")
-        copyfiles()
-        curinstprogress.AppendText(Environment.NewLine & "[CGUI] [SetupZ3] " & "[JM] Updating registry entries...")
         Try
+            curinstprogress.AppendText(Environment.NewLine & "[CGUI] [SetupZ3] " & "[JM] Copying installation files...")
+            copyfiles()
+            curinstprogress.AppendText(Environment.NewLine & "[CGUI] [SetupZ3] " & "[JM] Updating registry entries...")
             curinstprogress.AppendText(Environment.NewLine & "[CGUI] [SetupZ3] " & "[JM] Please wait...")
             ' If the Run key is missing, OpenSubKey returns Nothing and SetValue throws, which
             ' lands in the catch below like any other write failure.
-            My.Computer.Registry.CurrentUser.OpenSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Run", True).SetValue(Application.ProductName, instfl)
+            Using run = My.Computer.Registry.CurrentUser.OpenSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Run", True)
+                run.SetValue(Application.ProductName, instfl)
+            End Using
             ' Fills the bar whatever it shows: the Timer1 ticks add 40 and copyfiles adds 30, so
             ' 30 more reaches the default maximum of 100.
             ProgressBar1.Increment(ProgressBar1.Maximum - ProgressBar1.Value)
@@ -61,14 +63,16 @@ Public Class setupz3
     End Sub
 
     Sub instEveryone()
-        curinstprogress.AppendText(Environment.NewLine & "[CGUI] [SetupZ3] " & "[LM] Copying installation files...")
-        copyfiles()
-        curinstprogress.AppendText(Environment.NewLine & "[CGUI] [SetupZ3] " & "[LM] Updating Registry Entries...")
         Try
+            curinstprogress.AppendText(Environment.NewLine & "[CGUI] [SetupZ3] " & "[LM] Copying installation files...")
+            copyfiles()
+            curinstprogress.AppendText(Environment.NewLine & "[CGUI] [SetupZ3] " & "[LM] Updating Registry Entries...")
             curinstprogress.AppendText(Environment.NewLine & "[CGUI] [SetupZ3] " & "[LM] Please wait...")
             ' Writing under LocalMachine normally needs administrator rights; without them this
             ' throws and the user is sent back to Setupz1.
-            My.Computer.Registry.LocalMachine.OpenSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Run", True).SetValue(Application.ProductName, instfl)
+            Using run = My.Computer.Registry.LocalMachine.OpenSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Run", True)
+                run.SetValue(Application.ProductName, instfl)
+            End Using
             ProgressBar1.Increment(ProgressBar1.Maximum - ProgressBar1.Value)
             curinstprogress.AppendText(Environment.NewLine & "[CGUI] [SetupZ3] " & "[LM] Updating IST...")
             ' ist.cgui records the chosen scope, "JM" or "LM", in the inst folder made by
@@ -125,7 +129,7 @@ Public Class setupz3
                 My.Computer.FileSystem.CreateDirectory(instdir & "\events\error")
                 createversioninfos()
             Catch dex As Exception
-
+                Throw
             End Try
         End If
         curinstprogress.AppendText(Environment.NewLine & "[CGUI] [SetupZ3] " & "[CVI] 50% complete...")
@@ -145,10 +149,10 @@ Public Class setupz3
         ProgressBar1.Increment(10)
             Try
             ' The running setup executable itself becomes the installed program. A failed copy is
-            ' not reported.
+            ' passed on, and the caller reports the install as failed.
             My.Computer.FileSystem.CopyFile(Application.ExecutablePath, instfl, True)
         Catch syserr As Exception
-
+            Throw
         End Try
         curinstprogress.AppendText(Environment.NewLine & "[CGUI] [SetupZ3] " & "[CVI] 100% complete.")
         curinstprogress.AppendText(Environment.NewLine & "[CGUI] [SetupZ3] " & "[CVI] Waiting for session host to perform the next action.")

@@ -199,6 +199,19 @@ Public Class JobTests
         Assert.False(File.Exists(Inst & "/inst/ist.cgui"))
     End Sub
 
+    <Theory>
+    <InlineData("inst/vr.cgui")>
+    <InlineData("coregui.exe")>
+    Public Sub J4_UnwritableInstallFileFailsBackToSetupz1(name As String)
+        RunKey(Registry.CurrentUser, True)
+        ' A folder in the file's place: the record can't be written anew, the program can't be replaced.
+        Directory.CreateDirectory(Inst & "/" & name)
+        Choose("Just me")
+        Assert.Equal("Install Core-GUI: Installation failed at IE:4.", Message())
+        Shown("Setupz1")
+        Assert.Null(Registry.CurrentUser.OpenSubKey(RunPath).GetValue(product))
+    End Sub
+
     <Fact>
     Public Sub J5_UnknownInstallTypeInstallsNothing()
         ' Changed before Timer1's fifth tick reads it.
