@@ -133,7 +133,7 @@ Public Class setupz3
             End Try
         End If
         curinstprogress.AppendText(Environment.NewLine & "[CGUI] [SetupZ3] " & "[CVI] 50% complete...")
-            ProgressBar1.Increment(10)
+        ProgressBar1.Increment(10)
         ' A failed delete is ignored; the copy below also overwrites.
         If My.Computer.FileSystem.FileExists(instfl) = True Then
             Try
@@ -147,7 +147,7 @@ Public Class setupz3
         End If
         curinstprogress.AppendText(Environment.NewLine & "[CGUI] [SetupZ3] " & "[CVI] 80% complete.")
         ProgressBar1.Increment(10)
-            Try
+        Try
             ' The running setup executable itself becomes the installed program. A failed copy is
             ' passed on, and the caller reports the install as failed.
             My.Computer.FileSystem.CopyFile(Application.ExecutablePath, instfl, True)
