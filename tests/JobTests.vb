@@ -1,5 +1,5 @@
 ''' <summary>
-''' The jobs of ../shared/JOBS.md, run as a user would: the program's own Main runs on a thread of
+''' The installer's jobs, run as a user would: the program's own Main runs on a thread of
 ''' its own, and the test clicks its buttons, waits for its timers and closes its message boxes.
 ''' Each test works in a temporary folder (c:\cgui lands under it) and puts back the Run keys it
 ''' changed.
@@ -146,14 +146,14 @@ Public Class JobTests
     End Function
 
     <Fact>
-    Public Sub J1_StartOpensSetupz1ThenSetupz2()
+    Public Sub StartOpensSetupz1ThenSetupz2()
         Start()
         Click(Shown("Setupz1"), "Next")
         Shown("Setupz2")
     End Sub
 
     <Fact>
-    Public Sub J2_JustMeInstallsForTheCurrentUser()
+    Public Sub JustMeInstallsForTheCurrentUser()
         RunKey(Registry.CurrentUser, True)
         Dim z3 = Choose("Just me")
         Assert.Equal("justme", z3.Tag)
@@ -182,7 +182,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J3_EveryoneInstallsForAllUsers()
+    Public Sub EveryoneInstallsForAllUsers()
         RunKey(Registry.LocalMachine, True)
         Assert.Equal("everyone", Install("Everyone").Tag)
         Assert.Equal("c:\cgui\coregui.exe", Registry.LocalMachine.OpenSubKey(RunPath).GetValue(product))
@@ -190,7 +190,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J4_MissingRunKeyFailsBackToSetupz1()
+    Public Sub MissingRunKeyFailsBackToSetupz1()
         RunKey(Registry.CurrentUser, False)
         Choose("Just me")
         Assert.Equal("Install Core-GUI: Installation failed at IE:4.", Message())
@@ -202,7 +202,7 @@ Public Class JobTests
     <Theory>
     <InlineData("inst/vr.cgui")>
     <InlineData("coregui.exe")>
-    Public Sub J4_UnwritableInstallFileFailsBackToSetupz1(name As String)
+    Public Sub UnwritableInstallFileFailsBackToSetupz1(name As String)
         RunKey(Registry.CurrentUser, True)
         ' A folder in the file's place: the record can't be written anew, the program can't be replaced.
         Directory.CreateDirectory(Inst & "/" & name)
@@ -213,7 +213,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J5_UnknownInstallTypeInstallsNothing()
+    Public Sub UnknownInstallTypeInstallsNothing()
         ' Changed before Timer1's fifth tick reads it.
         Choose("Just me").Tag = "someone"
         Assert.Equal("Install Core-GUI: Invalid installation type. Installation cannot continue.", Message())
@@ -222,7 +222,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J6_DoneCompletesAndEndsTheProgram()
+    Public Sub DoneCompletesAndEndsTheProgram()
         RunKey(Registry.CurrentUser, True)
         Install("Just me")
         Click(Shown("setupz4"), "Done")
@@ -232,7 +232,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J7_InstallAgainKeepsFoldersAndReplacesFiles()
+    Public Sub InstallAgainKeepsFoldersAndReplacesFiles()
         RunKey(Registry.CurrentUser, True)
         Directory.CreateDirectory(Inst & "/events/info")
         Directory.CreateDirectory(Inst & "/inst")
